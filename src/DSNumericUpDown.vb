@@ -12,9 +12,10 @@ Public Class DSNumericUpDown
 
     Public Sub New()
         MyBase.New()
-        ' Reads the base class's non-public "upDownEdit" field. Without it no input could be
-        ' filtered, so construction fails.
+        ' Reads the base class's non-public edit box: "upDownEdit" on .NET, "txtView" on Mono.
+        ' Without it no input could be filtered, so construction fails.
         _textBox = GetPrivateField(Of TextBox)(Me, "upDownEdit")
+        If _textBox Is Nothing Then _textBox = GetPrivateField(Of TextBox)(Me, "txtView")
         If _textBox Is Nothing Then
             Throw New ArgumentNullException(Me.GetType.FullName & ": Can't find internal TextBox field.")
         End If

@@ -369,12 +369,12 @@ Friend Class PlayerFunctionalities
             'playing within the player.
             If zoomBy = 1 Then
                 ' Fit to window. With a 640x480 file in an 800-wide by 400-high parent,
-                ' aspratio is 1.333 and Width starts at 533. Height is over 400, so it becomes
-                ' 400 with Width 533, which keeps the file's proportions inside the parent.
+                ' aspratio is 1.333, Width starts at 533 and Height at 400, which keeps the
+                ' file's proportions inside the parent.
                 Dim aspratio As Double = _dsPlayerObj.FileWidth / _dsPlayerObj.FileHeight
                 Dim reverseAspRatio As Double = _dsPlayerObj.FileHeight / _dsPlayerObj.FileWidth
                 Width = _parentHeight * aspratio
-                Height = _parentWidth
+                Height = _parentHeight
                 If Width > _parentWidth Then
                     Height = _parentWidth * reverseAspRatio
                     Width = _parentWidth
@@ -485,9 +485,8 @@ Friend Class PlayerFunctionalities
     Public Sub BaseWindowSize(ByVal height As Integer, ByVal width As Integer, ByVal zoomIndex As Integer)
         _parentHeight = height
         _parentWidth = width
-        ' SetVideoWindow takes a percentage, with 1 meaning fit to window. This value is not
-        ' the 0 to 3 index that ChangeZoomValue maps.
-        SetVideoWindow(zoomIndex)
+        ' zoomIndex is the 0 to 3 index, which ChangeZoomValue maps to SetVideoWindow's percentage.
+        ChangeZoomValue(zoomIndex)
 
     End Sub
 
