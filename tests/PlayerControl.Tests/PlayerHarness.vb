@@ -1,8 +1,6 @@
 Imports System.IO
 Imports Xunit
 
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' A Player on a shown form, as a host joins it, with the saved settings at their defaults.
 ''' </summary>
@@ -53,30 +51,33 @@ Public Class PlayerHarness
         Loop While watch.ElapsedMilliseconds < ms
     End Sub
 
-    Public Function Find(Of T As Control)(ByVal name As String) As T
-        Return DirectCast(Player.Controls.Find(name, True)(0), T)
-    End Function
-
-    Public Function Button(ByVal name As String) As ToolStripItem
-        Return Find(Of ToolStrip)("toolStrpButtons").Items(name)
-    End Function
-
-    Public Function Text(ByVal name As String) As String
-        Return Find(Of Control)(name).Text
-    End Function
-
-    ''' <summary>The position label in seconds.</summary>
-    Public Function Seconds() As Double
-        Return TimeSpan.Parse(Text("lblDuration")).TotalSeconds
-    End Function
-
     ''' <summary>The video window: the control the DirectShow stand-in placed in the video panel.</summary>
     Public Function VideoWindow() As Control
-        For Each child As Control In Find(Of Panel)("pnlPlayerBase").Controls
+        For Each child As Control In Player.pnlPlayerBase.Controls
             If TypeOf child IsNot Label Then Return child
         Next
         Return Nothing
     End Function
+
+    ''' <summary>A private WithEvents field of the first commit's code, for the parts no public member reaches.</summary>
+    Public Shared Function Field(Of T)(ByVal owner As Object, ByVal name As String) As T
+        Return DirectCast(owner.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(owner), T)
+    End Function
+
+    ''' <summary>Answers the next modal dialog of type T that opens, from the dialog's own message loop.</summary>
+    Public Shared Sub WhenDialogOpens(Of T As Form)(ByVal answer As Action(Of T))
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   For Each open As Form In Application.OpenForms
+                                       If TypeOf open Is T AndAlso open.Visible Then
+                                           timer.Dispose()
+                                           answer(DirectCast(open, T))
+                                           Return
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Form.Dispose()

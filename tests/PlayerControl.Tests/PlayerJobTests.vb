@@ -1,14 +1,247 @@
+Imports System.Linq
+Imports System.IO
 Imports Xunit
 
+''' <summary>
+''' One test a job, driving the Player on a form as a host does, with the DirectShow stand-in beneath.
+''' </summary>
 Public Class PlayerJobTests
 
     <Fact>
-    Public Sub LoadShowsDurationOrAudioPanelOrNoPreview()
+    Public Sub LoadShowsDurationAudioPanelOrNoPreview()
         Using h As New PlayerHarness()
             h.Load("clip.avi")
-            Assert.Equal("00:00:04", h.Text("lblTotDuration"))
-            Assert.True(h.Button("btnPlay_Pause").Enabled)
-            Assert.Contains("Loaded", h.Events)
+            Assert.Equal("00:00:04", h.Player.lblTotDuration.Text)
+            Assert.True(h.Player.btnPlay_Pause.Enabled)
+            Assert.Equal({"Loaded"}, h.Events)
+
+            h.Load("tone.wav")
+            Assert.Equal("00:00:01", h.Player.lblTotDuration.Text)
+            Assert.False(h.Player.pnlPlayerBase.Visible)
+            Assert.NotNull(h.Player.pnlAudio.BackgroundImage)
+
+            h.Load("notmedia.avi")
+            Assert.Equal("No preview available", h.Player.lblFileName.Text)
+            Assert.False(h.Player.btnPlay_Pause.Enabled)
+            Assert.False(h.Player.tbrPlayer.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PlayPauseAndStop()
+        Using h As New PlayerHarness()
+            h.Load("clip.avi")
+            h.Player.btnPlay_Pause.PerformClick()
+            Assert.Equal("Started", h.Events.Last())
+            PlayerHarness.Pump(1300)
+            Assert.Equal("00:00:01", h.Player.lblDuration.Text)
+
+            h.Player.btnPlay_Pause.PerformClick()
+            Assert.Equal("Paused", h.Events.Last())
+            PlayerHarness.Pump(150)
+            Dim paused As Double = h.Player.tbrPlayer.Value
+            PlayerHarness.Pump(400)
+            Assert.Equal(paused, h.Player.tbrPlayer.Value)
+
+            h.Player.btnStop.PerformClick()
+            Assert.Equal("Stopped", h.Events.Last())
+            Assert.Equal("00:00:00", h.Player.lblDuration.Text)
+            Assert.False(h.Player.btnStop.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SeekBarMovesThePosition()
+        Using h As New PlayerHarness()
+            h.Load("clip.avi")
+            h.Player.tbrPlayer.Value = 25000000
+            PlayerHarness.Pump(100)
+            Assert.Equal("00:00:02", h.Player.lblDuration.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FastForwardAndRewindAtTheSpeedChosenInThePopup()
+        Using h As New PlayerHarness()
+            h.Load("clip.avi")
+            h.Player.btnPlaybackSettings.PerformClick()
+            Dim popup As PlaybackSpeedCtrl = PlayerHarness.Field(Of PlaybackSpeedCtrl)(h.Player, "_playbackSpeedCtrl")
+            popup.TrackBar1.Value = 2
+            popup.btnClose.PerformClick()
+            Assert.Equal("Play Speed: 3x", h.Player.lblPlaybackSpeedText.Text)
+            Global.PlayerControl.My.MySettings.Default.Reload()
+            Assert.Equal(3, Global.PlayerControl.My.MySettings.Default.PlayBackSpeed)
+
+            h.Player.btnFastFwd.PerformClick()
+            PlayerHarness.Pump(300)
+            ' Over twice real time: more than 0.6 s of video in 0.3 s.
+            Assert.InRange(h.Player.tbrPlayer.Value, 6000000.0, 40000000.0)
+
+            h.Player.btnFastRwd.PerformClick()
+            PlayerHarness.Pump(1500)
+            Assert.Equal("Stopped", h.Events.Last())
+            Assert.Equal("00:00:00", h.Player.lblDuration.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StepByFramesAndBySecondsWithTheStepSettingsPopup()
+        Using h As New PlayerHarness()
+            h.Load("clip.avi")
+            ' Ten frames at 10 fps.
+            h.Player.tsbtnStepForwardByFrame.PerformClick()
+            PlayerHarness.Pump(250)
+            Assert.Equal("00:00:01", h.Player.lblDuration.Text)
+
+            h.Player.btnStepSettings.PerformClick()
+            Dim popup As StepSettingsCtrl = PlayerHarness.Field(Of StepSettingsCtrl)(h.Player, "_StepSettingsCtrl")
+            popup.rbtnSeconds.Checked = True
+            popup.nudSeconds.Value = 2
+            popup.btnOk.PerformClick()
+            Global.PlayerControl.My.MySettings.Default.Reload()
+            Assert.False(Global.PlayerControl.My.MySettings.Default.StepByFrames)
+            Assert.Equal(2, Global.PlayerControl.My.MySettings.Default.NoOfStepSeconds)
+
+            h.Player.tsbtnStepForwardByFrame.PerformClick()
+            PlayerHarness.Pump(250)
+            Assert.Equal("00:00:03", h.Player.lblDuration.Text)
+            h.Player.tsBtnStepBackwardByFrame.PerformClick()
+            PlayerHarness.Pump(250)
+            Assert.Equal("00:00:01", h.Player.lblDuration.Text)
+
+            ' The Player Settings dialog: 20 frames a step, by frames, applies at once.
+            PlayerHarness.WhenDialogOpens(Of SeekSettings)(
+                Sub(dialog)
+                    dialog.rbtnSeekFrames.Checked = True
+                    dialog.nudSeekFrames.Text = "20"
+                    dialog.btnOK.PerformClick()
+                End Sub)
+            h.Player.ShowSeekDialog()
+            h.Player.tsbtnStepForwardByFrame.PerformClick()
+            PlayerHarness.Pump(250)
+            Assert.Equal("00:00:03", h.Player.lblDuration.Text)
+        End Using
+
+        Using dialog As New CustomFramesDlg(CustomFramesDlg.DialogModes.FramesMode, 15)
+            PlayerHarness.WhenDialogOpens(Of CustomFramesDlg)(Sub(d) d.OK_Button.PerformClick())
+            Assert.Equal(DialogResult.OK, dialog.ShowDialog())
+            Assert.Equal(15, dialog.Value)
+            Assert.Equal("frame(s)", dialog.lblText.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SnapshotWritesTheCurrentFrame()
+        Using h As New PlayerHarness()
+            Dim taken As Tuple(Of String, String, Date) = Nothing
+            AddHandler h.Player.SnapshotTaken, Sub(temp, source, fileDate) taken = Tuple.Create(temp, source, fileDate)
+            h.Load("clip.avi")
+            h.Player.btnPlay_Pause.PerformClick()
+            PlayerHarness.Pump(1300)
+            h.Player.btnTakeSnapshot.PerformClick()
+
+            Assert.Equal("Paused", h.Events.Last())
+            Assert.Equal(PlayerHarness.Media("clip.avi"), taken.Item2)
+            Assert.Equal(File.GetCreationTime(taken.Item2).AddSeconds(1), taken.Item3)
+            Assert.StartsWith(SMPGlobals.GetTempFolderName(), taken.Item1)
+            Using snapshot As New Bitmap(taken.Item1)
+                Assert.Equal(New Size(32, 24), snapshot.Size)
+            End Using
+            File.Delete(taken.Item1)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ZoomSizesTheVideoWindow()
+        Using h As New PlayerHarness()
+            h.Load("clip.avi")
+            Dim panel As Size = h.Player.pnlPlayerBase.ClientSize
+            h.Player.SetZoom(Player.ZoomIndex.FiftyPercent)
+            PlayerHarness.Pump(700)
+            ' 16 x 12 less 4 px margins on each side, centred.
+            Assert.Equal(New Rectangle((h.Player.Width - 16 + 4) \ 2, (h.Player.Height - h.Player.plnlBottom.Height - 12 + 4) \ 2, 8, 4), h.VideoWindow().Bounds)
+
+            h.Player.SetZoom(Player.ZoomIndex.FitToWindow)
+            PlayerHarness.Pump(700)
+            Dim height As Integer = h.Player.Height - h.Player.plnlBottom.Height
+            Assert.Equal(New Size(CInt(height * 4 / 3) - 8, height - 8), h.VideoWindow().Size)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FullScreenOnAndOff()
+        Using h As New PlayerHarness()
+            h.Load("clip.avi")
+            Dim normal As Rectangle = h.VideoWindow().Bounds
+            Dim window As Control = h.VideoWindow()
+            h.Player.SetPlayerEcreenMode(True)
+            PlayerHarness.Pump(100)
+            Assert.Equal(Screen.PrimaryScreen.Bounds.Size, window.Size)
+            Assert.NotSame(h.Form, window.FindForm())
+
+            h.Player.SetPlayerEcreenMode(False)
+            PlayerHarness.Pump(100)
+            Assert.Same(h.Player.pnlPlayerBase, window.Parent)
+            Assert.Equal(normal, window.Bounds)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EndOfStreamAsksForTheNextFileOnlyWithContinuousPlayback()
+        Using h As New PlayerHarness(continuous:=True)
+            h.Load("clip.avi")
+            h.Player.tbrPlayer.Value = 36000000
+            h.Player.btnPlay_Pause.PerformClick()
+            PlayerHarness.Pump(1200)
+            Assert.Equal(1, h.Events.FindAll(Function(e) e = "Next True").Count)
+            Assert.Equal("Stopped", h.Events.Last(Function(e) e <> "Next True"))
+        End Using
+
+        Using h As New PlayerHarness(continuous:=False)
+            h.Load("clip.avi")
+            h.Player.tbrPlayer.Value = 36000000
+            h.Player.btnPlay_Pause.PerformClick()
+            PlayerHarness.Pump(1200)
+            Assert.Equal("Stopped", h.Events.Last())
+            Assert.DoesNotContain("Next True", h.Events)
+        End Using
+
+        Using h As New PlayerHarness(continuous:=True)
+            h.Load("photo.png", "Photo")
+            PlayerHarness.Pump(2500)
+            Assert.DoesNotContain("Next True", h.Events)
+            PlayerHarness.Pump(1000)
+            Assert.Equal(1, h.Events.FindAll(Function(e) e = "Next True").Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NextAndPreviousButtonsRaiseTheirEvents()
+        Using h As New PlayerHarness()
+            h.Load("clip.avi")
+            h.Player.UpdateNextPreviousButtons(True, True)
+            h.Player.btnLoadNextFile.PerformClick()
+            h.Player.btnLoadPreviousFile.PerformClick()
+            Assert.Equal({"Loaded", "Next False", "Previous"}, h.Events)
+
+            h.Player.UpdateNextPreviousButtons(False, True)
+            Assert.False(h.Player.btnLoadNextFile.Enabled)
+            Assert.True(h.Player.btnLoadPreviousFile.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClearAndRename()
+        Using h As New PlayerHarness()
+            h.Load("clip.avi")
+            h.Player.RenameLoadedFileName("renamed.avi")
+            Assert.Equal(PlayerHarness.Media("renamed.avi"), h.Player.FileName)
+
+            h.Player.ClearVideo_Control()
+            Assert.Equal("Please select a file to preview", h.Player.lblFileName.Text)
+            Assert.False(h.Player.btnPlay_Pause.Enabled)
+            Assert.False(h.Player.tbrPlayer.Enabled)
+            Assert.False(h.Player.pnlPlayerBase.Visible)
         End Using
     End Sub
 End Class
