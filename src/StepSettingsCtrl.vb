@@ -107,11 +107,12 @@ Public Class StepSettingsCtrl : Inherits CustomPopupControls.CustomPopupControls
     End Sub
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
+        ValidateInput()
         _seekByFrame = rbtnFrames.Checked
-        ' Convert.ToInt32 rounds a Decimal to the nearest even integer, so 2.5 becomes 2 and 3.5
-        ' becomes 4.
-        _seekFrames = Convert.ToInt32(nudFrames.Value)
-        _seekSeconds = Convert.ToInt32(nudSeconds.Value)
+        ' The entries are read as the boxes show them, once ValidateInput has checked them, as
+        ' SeekSettings does: Mono's NumericUpDown can keep an older Value after its text is set.
+        _seekFrames = CInt(nudFrames.Text)
+        _seekSeconds = CInt(nudSeconds.Text)
 
         ' The properties are updated before the panel closes and before the event, so
         ' SaveStepSettings handlers read the new choice.
