@@ -79,6 +79,11 @@ Public Class PlayerHarness
         timer.Start()
     End Sub
 
+    ''' <summary>Puts text in a numeric box's edit box, as typing does.</summary>
+    Public Shared Sub Type(ByVal box As DSNumericUpDown, ByVal text As String)
+        Field(Of TextBox)(box, "_textBox").Text = text
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Form.Dispose()
     End Sub

@@ -96,7 +96,7 @@ Public Class PlayerJobTests
             h.Player.btnStepSettings.PerformClick()
             Dim popup As StepSettingsCtrl = PlayerHarness.Field(Of StepSettingsCtrl)(h.Player, "_StepSettingsCtrl")
             popup.rbtnSeconds.Checked = True
-            popup.nudSeconds.Value = 2
+            PlayerHarness.Type(popup.nudSeconds, "2")
             popup.btnOk.PerformClick()
             Global.PlayerControl.My.MySettings.Default.Reload()
             Assert.False(Global.PlayerControl.My.MySettings.Default.StepByFrames)
@@ -113,7 +113,7 @@ Public Class PlayerJobTests
             PlayerHarness.WhenDialogOpens(Of SeekSettings)(
                 Sub(dialog)
                     dialog.rbtnSeekFrames.Checked = True
-                    dialog.nudSeekFrames.Text = "20"
+                    PlayerHarness.Type(dialog.nudSeekFrames, "20")
                     dialog.btnOK.PerformClick()
                 End Sub)
             h.Player.ShowSeekDialog()
