@@ -73,9 +73,9 @@ Public Class PlayerJobTests
             Assert.Equal(3, Global.PlayerControl.My.MySettings.Default.PlayBackSpeed)
 
             h.Player.btnFastFwd.PerformClick()
-            PlayerHarness.Pump(300)
-            ' Over twice real time: more than 0.6 s of video in 0.3 s.
-            Assert.InRange(h.Player.tbrPlayer.Value, 6000000.0, 40000000.0)
+            PlayerHarness.Pump(200)
+            ' Over twice real time: more than 0.4 s of video in 0.2 s, and not yet at the end.
+            Assert.InRange(h.Player.tbrPlayer.Value, 4000000.0, 39000000.0)
 
             h.Player.btnFastRwd.PerformClick()
             PlayerHarness.Pump(1500)
