@@ -83,7 +83,8 @@ Friend Class GraphObject
         If _state = FilterState.Running AndAlso Not _completeQueued AndAlso Position >= _stopPosition Then
             _completeQueued = True
             _events.Enqueue(EventCode.Complete)
-            If _notifyWindow <> IntPtr.Zero Then PostMessage(_notifyWindow, _notifyMessage, IntPtr.Zero, _notifyInstance)
+            ' As with PostMessage on Windows, a window that is gone gets nothing.
+            If Control.FromHandle(_notifyWindow) IsNot Nothing Then PostMessage(_notifyWindow, _notifyMessage, IntPtr.Zero, _notifyInstance)
         End If
         ShowFrame(False)
     End Sub
@@ -113,7 +114,7 @@ Friend Class GraphObject
     End Property
 
     Private Sub ShowFrame(ByVal always As Boolean)
-        If _window IsNot Nothing Then _window.Show(_media, Position, always)
+        If _window IsNot Nothing AndAlso Not _window.IsDisposed Then _window.Show(_media, Position, always)
     End Sub
 
     Public Function RenderFile(ByVal file As String, ByVal playList As String) As Integer Implements IGraphBuilder.RenderFile

@@ -85,6 +85,7 @@ Public Class PlayerHarness
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Player.DisposePreviewControl()
         Form.Dispose()
     End Sub
 End Class
