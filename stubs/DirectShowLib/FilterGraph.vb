@@ -49,6 +49,9 @@ Friend Class GraphObject
     Private _notifyWindow, _notifyInstance, _drain As IntPtr
     Private _notifyMessage As Integer
     Private _window As VideoWindow
+    Private _owner As Control
+    ''' <summary>The place SetWindowPosition gives the window in its owner, kept in full screen too.</summary>
+    Private _bounds As Rectangle
     Private _fullScreenForm As Form
     Private WithEvents _timer As New Timer With {.Interval = 20}
 
@@ -255,6 +258,7 @@ Friend Class GraphObject
         If parent Is Nothing OrElse _media Is Nothing OrElse _media.Video Is Nothing Then Return E_UNEXPECTED
         _window = New VideoWindow()
         AddHandler _window.KeyDown, Sub(s, e) If _drain <> IntPtr.Zero Then PostMessage(_drain, WM_KEYDOWN, New IntPtr(e.KeyValue), IntPtr.Zero)
+        _owner = parent
         parent.Controls.Add(_window)
         _window.BringToFront()
         Return 0
@@ -273,16 +277,14 @@ Friend Class GraphObject
         If _window Is Nothing Then Return E_UNEXPECTED
         If fullScreen <> OABool.False AndAlso _fullScreenForm Is Nothing Then
             _fullScreenForm = New Form With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual, .Bounds = Screen.PrimaryScreen.Bounds, .BackColor = Color.Black, .TopMost = True}
-            _window.Tag = Tuple.Create(_window.Parent, _window.Bounds)
             _window.Parent = _fullScreenForm
             _window.Bounds = _fullScreenForm.ClientRectangle
             _fullScreenForm.Show()
             _window.Focus()
         ElseIf fullScreen = OABool.False AndAlso _fullScreenForm IsNot Nothing Then
-            Dim place As Tuple(Of Control, Rectangle) = _window.Tag
-            _window.Parent = place.Item1
-            _window.Bounds = place.Item2
-                _window.BringToFront()
+            _window.Parent = _owner
+            _window.Bounds = _bounds
+            _window.BringToFront()
             _fullScreenForm.Dispose()
             _fullScreenForm = Nothing
         End If
@@ -291,8 +293,8 @@ Friend Class GraphObject
 
     Public Function SetWindowPosition(ByVal left As Integer, ByVal top As Integer, ByVal width As Integer, ByVal height As Integer) As Integer Implements IVideoWindow.SetWindowPosition
         If _window Is Nothing Then Return E_UNEXPECTED
-        Dim bounds As New Rectangle(left, top, Math.Max(0, width), Math.Max(0, height))
-        If _fullScreenForm Is Nothing Then _window.Bounds = bounds Else _window.Tag = Tuple.Create(DirectCast(_window.Tag, Tuple(Of Control, Rectangle)).Item1, bounds)
+        _bounds = New Rectangle(left, top, Math.Max(0, width), Math.Max(0, height))
+        If _fullScreenForm Is Nothing Then _window.Bounds = _bounds
         Return 0
     End Function
 End Class
