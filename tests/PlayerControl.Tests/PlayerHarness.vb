@@ -42,6 +42,13 @@ Public Class PlayerHarness
         Pump(50)
     End Sub
 
+    ''' <summary>Plays the loaded clip from 3.6 s until it has ended.</summary>
+    Public Sub PlayToEnd()
+        Player.tbrPlayer.Value = 36000000
+        Player.btnPlay_Pause.PerformClick()
+        Pump(1200)
+    End Sub
+
     ''' <summary>Runs the message loop for ms milliseconds, so timers and posted messages run.</summary>
     Public Shared Sub Pump(ByVal ms As Integer)
         Dim watch As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()

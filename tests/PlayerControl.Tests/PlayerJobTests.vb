@@ -190,18 +190,14 @@ Public Class PlayerJobTests
     Public Sub EndOfStreamAsksForTheNextFileOnlyWithContinuousPlayback()
         Using h As New PlayerHarness(continuous:=True)
             h.Load("clip.avi")
-            h.Player.tbrPlayer.Value = 36000000
-            h.Player.btnPlay_Pause.PerformClick()
-            PlayerHarness.Pump(1200)
+            h.PlayToEnd()
             Assert.Equal(1, h.Events.FindAll(Function(e) e = "Next True").Count)
             Assert.Equal("Stopped", h.Events.Last(Function(e) e <> "Next True"))
         End Using
 
         Using h As New PlayerHarness(continuous:=False)
             h.Load("clip.avi")
-            h.Player.tbrPlayer.Value = 36000000
-            h.Player.btnPlay_Pause.PerformClick()
-            PlayerHarness.Pump(1200)
+            h.PlayToEnd()
             Assert.Equal("Stopped", h.Events.Last())
             Assert.DoesNotContain("Next True", h.Events)
         End Using

@@ -155,15 +155,10 @@ Public Class RuleTests
     Public Sub SecondEndOfStreamOfOneFileDoesNotAdvanceAgain()
         Using h As New PlayerHarness(continuous:=True)
             h.Load("clip.avi")
-            Dim playToEnd = Sub()
-                                h.Player.tbrPlayer.Value = 36000000
-                                h.Player.btnPlay_Pause.PerformClick()
-                                PlayerHarness.Pump(1000)
-                            End Sub
-            playToEnd()
-            playToEnd()
+            h.PlayToEnd()
+            h.PlayToEnd()
             Assert.Equal(1, h.Events.FindAll(Function(e) e = "Next True").Count)
-            playToEnd()
+            h.PlayToEnd()
             Assert.Equal(2, h.Events.FindAll(Function(e) e = "Next True").Count)
         End Using
     End Sub
