@@ -3,8 +3,9 @@ Imports PlayerControl
 
 ''' <summary>
 ''' An example host: a form with a Player on it, whose list is the media files named on the
-''' command line. It loads the first, moves through the list when the Player asks, and prints each
-''' event the Player raises as one line on standard output.
+''' command line. It loads the first, moves through the list when the Player asks, plays the next
+''' file when the Player advances by itself, and prints each event the Player raises as one line on
+''' standard output.
 ''' </summary>
 Public Class HostForm
     Inherits Form
@@ -67,7 +68,9 @@ Public Class HostForm
 
     Private Sub _player_LoadNextTrack(ByVal playNextFile As Boolean) Handles _player.LoadNextTrack
         Report("LoadNextTrack " & playNextFile)
-        If _index < _files.Length - 1 Then LoadTrack(_index + 1)
+        If _index >= _files.Length - 1 Then Exit Sub
+        LoadTrack(_index + 1)
+        If playNextFile Then _player.Player_PlayPauseFile()
     End Sub
 
     Private Sub _player_LoadPreviousTrack() Handles _player.LoadPreviousTrack
