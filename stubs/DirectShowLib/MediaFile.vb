@@ -61,7 +61,7 @@ Friend Class MediaFile
                     reader.ReadInt32()
                     Select Case Ascii(reader.ReadBytes(4))
                         Case "AVI "
-                            media.ReadChunks(reader, reader.BaseStream.Length, New MediaStream() {Nothing})
+                            media.ReadChunks(reader, reader.BaseStream.Length, Nothing)
                         Case "WAVE"
                             media.ReadWave(reader)
                     End Select
@@ -83,10 +83,10 @@ Friend Class MediaFile
     End Function
 
     ''' <summary>
-    ''' Walks the chunks up to endPos, descending into LIST chunks. current(0) is the stream whose
+    ''' Walks the chunks up to endPos, descending into LIST chunks. current is the stream whose
     ''' 'strh' and 'strf' are being read.
     ''' </summary>
-    Private Sub ReadChunks(ByVal reader As BinaryReader, ByVal endPos As Long, ByVal current As MediaStream())
+    Private Sub ReadChunks(ByVal reader As BinaryReader, ByVal endPos As Long, ByRef current As MediaStream)
         While reader.BaseStream.Position + 8 <= endPos
             Dim id As String = Ascii(reader.ReadBytes(4))
             Dim size As Integer = reader.ReadInt32()
@@ -95,8 +95,8 @@ Friend Class MediaFile
             If id = "LIST" Then
                 Dim kind As String = Ascii(reader.ReadBytes(4))
                 If kind = "strl" Then
-                    current(0) = New MediaStream()
-                    Streams.Add(current(0))
+                    current = New MediaStream()
+                    Streams.Add(current)
                 End If
                 ReadChunks(reader, chunkEnd, current)
             ElseIf id = "strh" Then
@@ -106,18 +106,18 @@ Friend Class MediaFile
                 Dim rate As Integer = reader.ReadInt32()
                 reader.ReadInt32()
                 Dim length As Integer = reader.ReadInt32()
-                current(0).IsVideo = (fccType = "vids")
+                current.IsVideo = (fccType = "vids")
                 If rate > 0 Then
-                    current(0).FrameTime = CLng(10000000.0 * scale / rate)
-                    current(0).Length = CLng(10000000.0 * length * scale / rate)
+                    current.FrameTime = CLng(10000000.0 * scale / rate)
+                    current.Length = CLng(10000000.0 * length * scale / rate)
                 End If
-            ElseIf id = "strf" AndAlso current(0).IsVideo Then
+            ElseIf id = "strf" AndAlso current.IsVideo Then
                 reader.ReadInt32()
-                current(0).Width = reader.ReadInt32()
-                current(0).Height = reader.ReadInt32()
+                current.Width = reader.ReadInt32()
+                current.Height = reader.ReadInt32()
                 reader.ReadInt16()
-                current(0).BitCount = reader.ReadInt16()
-                current(0).Compression = reader.ReadInt32()
+                current.BitCount = reader.ReadInt16()
+                current.Compression = reader.ReadInt32()
             ElseIf id.Length = 4 AndAlso Char.IsDigit(id(0)) AndAlso Char.IsDigit(id(1)) AndAlso (id.EndsWith("db") OrElse id.EndsWith("dc")) Then
                 Dim index As Integer = CInt(id.Substring(0, 2))
                 If index < Streams.Count AndAlso Streams(index).IsVideo Then
