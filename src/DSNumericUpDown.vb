@@ -2,8 +2,8 @@ Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The edit box rejects input that is not numeric or would exceed Maximum. Empty or low text is
-''' raised to Minimum when focus is lost.
+''' The edit box rejects input that is not numeric or would exceed Maximum. Empty, non-numeric or
+''' low text is raised to Minimum when focus is lost.
 ''' </summary>
 Public Class DSNumericUpDown
     Inherits NumericUpDown
@@ -41,12 +41,12 @@ Public Class DSNumericUpDown
     End Sub
 
     Private Sub _textBox_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles _textBox.LostFocus, MyBase.LostFocus
-        If String.IsNullOrEmpty(_textBox.Text) Then
+        If String.IsNullOrEmpty(_textBox.Text) OrElse Not IsNumeric(_textBox.Text) Then
             _textBox.Text = Me.Minimum
         Else
-            If CInt(_textBox.Text) < Me.Minimum Then
+            If CDbl(_textBox.Text) < Me.Minimum Then
                 _textBox.Text = Me.Minimum
-            ElseIf CInt(_textBox.Text) > Me.Maximum Then
+            ElseIf CDbl(_textBox.Text) > Me.Maximum Then
                 _textBox.Text = Me.Maximum
             End If
         End If
@@ -85,7 +85,7 @@ Public Class DSNumericUpDown
             Dim beforeText As String = baseText.Insert(_textBox.SelectionStart, newText)
 
             If IsNumeric(beforeText) Then
-                If CType(beforeText, Integer) > Me.Maximum Then
+                If CType(beforeText, Double) > Me.Maximum Then
                     Return False
                 End If
             Else

@@ -146,7 +146,7 @@ Public Class DSPlayer
     ''' <summary>
     ''' Writes the frame at the graph's current position to fileName as a bitmap of the video's
     ''' native size, using a separate MediaDet opened on the same file. Needs a loaded file, since
-    ''' the position comes from _dsGraphObj.
+    ''' the position comes from _dsGraphObj. A failure is thrown to the caller.
     ''' </summary>
     Public Sub TakeSnapshot(ByVal fileName As String)
 
@@ -163,27 +163,32 @@ Public Class DSPlayer
             ' Set the input file
             _hResult = Me._dsMediaDetObj.put_Filename(_filePath)
             If _hResult < 0 Then
+                Marshal.ThrowExceptionForHR(_hResult)
             End If
 
             ' Get the current time position
             _hResult = Me._dsSeekObj.GetPositions(_currentPosition, _stopPosition)
             If _hResult < 0 Then
+                Marshal.ThrowExceptionForHR(_hResult)
             End If
 
             ' Compute the actual time
             dblTime = _currentPosition / _stopPosition
             _hResult = Me._dsMediaDetObj.get_StreamLength(length)
             If _hResult < 0 Then
+                Marshal.ThrowExceptionForHR(_hResult)
             End If
 
             ' Capture the still from the current position
             _hResult = Me._dsMediaDetObj.WriteBitmapBits(length * dblTime, sampleSize.Width, sampleSize.Height, fileName)
             If _hResult < 0 Then
+                Marshal.ThrowExceptionForHR(_hResult)
             End If
 
         Catch ex As System.Runtime.InteropServices.COMException
-
+            Throw
         Catch ex As Exception
+            Throw
         Finally
 
             If Not Me._dsMediaDetObj Is Nothing Then
@@ -438,9 +443,11 @@ Public Class DSPlayer
 
     Public Function Play() As Integer
 
-        ' Only a PAUSED player keeps its position timer. Every other prior state gets a new one at
-        ' 100 ms, i.e. ten CurrentPosition events a second.
-        If _currentState = DSPlayer.PlayerState.NONE Or _currentState = DSPlayer.PlayerState.PLAYING_STOPPED Or _currentState = DSPlayer.PlayerState.FAST_BACKWARD Or _currentState = DSPlayer.PlayerState.FAST_FORWARD Then
+        ' Only a PAUSED or PLAYING player whose timer LoadFile has not released keeps its position
+        ' timer. Every other gets a new one at 100 ms, i.e. ten CurrentPosition events a second; the
+        ' old one is disposed, since in the fast modes it is still running.
+        If _tmrNotifyCurrentPosition Is Nothing Or _currentState = DSPlayer.PlayerState.NONE Or _currentState = DSPlayer.PlayerState.PLAYING_STOPPED Or _currentState = DSPlayer.PlayerState.FAST_BACKWARD Or _currentState = DSPlayer.PlayerState.FAST_FORWARD Then
+            If _tmrNotifyCurrentPosition IsNot Nothing Then _tmrNotifyCurrentPosition.Dispose()
             _tmrNotifyCurrentPosition = New Timer()
             _tmrNotifyCurrentPosition.Interval = 100
         End If
@@ -579,7 +586,7 @@ Public Class DSPlayer
 
         ' Tick interval in ms is 1000 / (rounded fps × PlaybackSpeed). At 25 fps and speed 2 that
         ' is 1000 / 50 = 20 ms. Timer.Interval rejects values below 1, so the product must stay at
-        ' or under 1000, and FrameRate must round to at least 1.
+        ' or under 1000. FrameRate is at least 1, also for audio-only files.
         _timerPlaybackVideo.Interval = CInt(1000 / (CInt(FrameRate) * PlaybackSpeed))
         _timerPlaybackVideo.Start()
         _currentState = PlayerState.FAST_FORWARD
@@ -622,6 +629,8 @@ Public Class DSPlayer
         End If
         ' Find the first video stream
         For i As Integer = 0 To streams - 1
+            ' Frees the format block of the stream read before, which this one would overwrite.
+            DsUtils.FreeAMMediaType(mediaTypeObj)
             _hResult = _dsMediaDetObj.put_CurrentStream(i)
             If _hResult < 0 Then
                 Return _hResult
@@ -642,6 +651,7 @@ Public Class DSPlayer
                 _frameRate = 0.0
                 _hResult = _dsMediaDetObj.get_FrameRate(_frameRate)
                 If _hResult < 0 Then
+                    DsUtils.FreeAMMediaType(mediaTypeObj)
                     Return _hResult
                 End If
                 ' mark it as a video, so we set the _isVideoPresent to TRUE
@@ -664,8 +674,8 @@ Public Class DSPlayer
 
                 End If
                 If _frameRate = 0.0 Then
-
-                    _frameRate = (1 / vih.AvgTimePerFrame)
+                    ' Frames per second from the frame time in 100-ns units, or its 30 fps fallback.
+                    _frameRate = 10000000 / _avgFrameperSeconds
                 End If
                 ' The first video stream wins; later streams are not inspected.
                 Exit For
@@ -677,7 +687,7 @@ Public Class DSPlayer
         'free all the resources associated with mediaTypeObj object
         If mediaTypeObj IsNot Nothing Then
 
-            ' Frees the format block of the last media type read, once, after the loop.
+            ' Frees the format block of the last media type read.
             DsUtils.FreeAMMediaType(mediaTypeObj)
 
             mediaTypeObj = Nothing
@@ -975,10 +985,14 @@ Public Class DSPlayer
         End Set
     End Property
 
+    ''' <summary>
+    ''' Never below 1, so the fast-motion tick and step stay finite without a video stream or with
+    ''' fewer than one frame a second.
+    ''' </summary>
     Private ReadOnly Property FrameRate() As Double
         Get
 
-            Return _frameRate
+            Return Math.Max(1, _frameRate)
         End Get
     End Property
 

@@ -425,10 +425,11 @@ Public Class Player
             End If
             Me.Cursor = Cursors.WaitCursor
             fileNameToLoad = fileName
-            ' This cancels a pending delayed zoom before loading. If the zoom index was not
-            ' already 0, the next line raises SelectedIndexChanged, which starts a new 500 ms
-            ' timer for Fit to Window.
+            ' This cancels a pending delayed zoom and a previous photo's advance before loading.
+            ' If the zoom index was not already 0, the next line raises SelectedIndexChanged,
+            ' which starts a new 500 ms timer for Fit to Window.
             tmrZoomChanged.Enabled = False
+            tmrPhotoInterval.Stop()
             cboZoom.SelectedIndex = 0
             lblscrollPos.X = 0
             lblscrollPos.Y = 0
@@ -972,7 +973,7 @@ Public Class Player
     ''' <summary>
     ''' Messages with id WM_GRAPHNOTIFY go only to functionality.ProcessWindowEvents and are not
     ''' passed on to the base window procedure. Every other message takes the normal path.
-    ''' Exceptions from either branch are caught and dropped here.
+    ''' Exceptions from either branch are caught and logged here.
     ''' </summary>
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         Try
@@ -982,7 +983,7 @@ Public Class Player
                 MyBase.WndProc(m)
             End If
         Catch ex As Exception
-
+            WriteInLog("Error Occured in Player.WndProc() " & ex.StackTrace, LogFileType.Errors)
         End Try
     End Sub
 
@@ -996,7 +997,7 @@ Public Class Player
             End If
 
             ' lblDuration must hold "hh:mm:ss", the ZEROSTRING form; for example "00:01:30"
-            ' becomes 1 minute 30 seconds. Text in any other form throws and lands in the Catch
+            ' becomes 1 minute 30 seconds. Text in any other form throws and lands in the last Catch
             ' below.
             Dim str As String = lblDuration.Text
             Dim parts As String() = str.Split(New [Char]() {":"c})
@@ -1022,8 +1023,11 @@ Public Class Player
             End If
             functionality.TakeSnapshot(SnapshotFileName)
             RaiseEvent SnapshotTaken(SnapshotFileName, fileNameToLoad, defaultFileDate)
-        Catch ex As Exception
+        Catch ex As IO.FileNotFoundException
             MessageBox.Show("File is not present at this location." + vbNewLine + "It may have been moved, renamed or deleted.", "File Not Found", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+        Catch ex As Exception
+            WriteInLog("Error Occured in Player.TakeSnapshot() " & ex.StackTrace, LogFileType.Errors)
+            MessageBox.Show(ex.Message, "Snapshot", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -1138,8 +1142,9 @@ Public Class Player
     Private Sub tmrPhotoInterval_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrPhotoInterval.Tick
         ' The timer is stopped first so each photo requests the next file only once.
         tmrPhotoInterval.Stop()
-        ' True marks an automatic advance; the Next button raises False.
-        RaiseEvent LoadNextTrack(True)
+        ' True marks an automatic advance; the Next button raises False. Turning continuous
+        ' playback off before the tick cancels the advance.
+        If IsPlayContinousTracks Then RaiseEvent LoadNextTrack(True)
     End Sub
     Private Sub btnStepSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStepSettings.Click
         Dim toolStripPoint As Point = toolStrpButtons.PointToScreen(New Point(btnStepSettings.Bounds.Location.X, btnStepSettings.Bounds.Location.Y))

@@ -55,7 +55,7 @@ Friend Class PlayerFunctionalities
 
 #Region " Friend Properties "
 
-    Public Property PlaybackSpeedMode As PlaybackSpeedModes
+    Public Property PlaybackSpeedMode As PlaybackSpeedModes = PlaybackSpeedModes.Normal
 
     Public ReadOnly Property SeekByFrames As Boolean
         Get
@@ -177,6 +177,7 @@ Friend Class PlayerFunctionalities
         ' The dialog result is not checked, so its values are applied however the dialog is
         ' closed.
         SetSeekSettings(objSeekSetting.SeekInFrames, objSeekSetting.SeekInSeconds, objSeekSetting.SeekByFrame)
+        objSeekSetting.Dispose()
     End Sub
     Public Sub SetSeekSettings(ByVal seekFrameInterval As Integer, ByVal seekSecondsInterval As Integer, ByVal seekByFrame As Boolean)
         ' Seeking by frames and seeking by time are kept mutually exclusive. Both interval
@@ -225,7 +226,7 @@ Friend Class PlayerFunctionalities
             End If
 
         Catch ex As Exception
-
+            SMPGlobals.WriteInLog("Error Occured in PlayerFunctionalities.ResumeFile() " & ex.StackTrace, SMPGlobals.LogFileType.Errors)
         Finally
 
         End Try
@@ -429,8 +430,7 @@ Friend Class PlayerFunctionalities
     Public Sub GetFileDuration(ByVal fileDuration As Long)
         ' fileDuration is in 100-nanosecond units, so 10,000,000 make one second. For example,
         ' 37,230,000,000 gives 3723 s, which is hrs 1, mins trunc(62.05 - 60) = 2 and secs 3,
-        ' formatted as "01:02:03". The result is written to TotalDuration, so whichever value
-        ' was formatted last is what totDur holds.
+        ' formatted as "01:02:03". The result is written to TotalDuration.
         Dim duration As Double
         Dim hrs, mins, secs As Long
         duration = Math.Truncate(fileDuration / 10000000.0)
@@ -608,10 +608,12 @@ Friend Class PlayerFunctionalities
     End Sub
     Private Sub _dsPlayerObj_CurrentPosition(ByVal currentPosition As Long) Handles _dsPlayerObj.CurrentPosition
         RaiseEvent UpdateTbrPosition(currentPosition, _fileDuration)
-        ' This reuses the duration formatter on the position, so totDur now holds the current
-        ' position, and FrameProgress receives that text rather than the file length.
+        ' This reuses the duration formatter on the position for FrameProgress, then gives
+        ' TotalDuration back the file length.
+        Dim fileLength As String = totDur
         GetFileDuration(currentPosition)
         RaiseEvent FrameProgress(totDur)
+        totDur = fileLength
     End Sub
     Private Sub _dsPlayerObj_EndOfFile(ByVal fileName As String) Handles _dsPlayerObj.EndOfFile
         RaiseEvent EndOfStreamDetected(fileName)

@@ -79,7 +79,6 @@ Namespace DES
 
         Public Function get_StreamMediaType(ByVal mediaType As AMMediaType) As Integer Implements IMediaDet.get_StreamMediaType
             If Current Is Nothing Then Return E_INVALIDARG
-            DsUtils.FreeAMMediaType(mediaType)
             If Current.IsVideo Then
                 Dim header As New VideoInfoHeader With {.AvgTimePerFrame = Current.FrameTime}
                 header.BmiHeader.Width = Current.Width

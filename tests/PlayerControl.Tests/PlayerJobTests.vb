@@ -48,6 +48,23 @@ Public Class PlayerJobTests
             Assert.Equal("00:00:00", h.Player.lblDuration.Text)
             Assert.False(h.Player.btnStop.Enabled)
         End Using
+
+        ' A DSPlayer used on its own plays a file loaded while another one plays.
+        Using form As New Form()
+            form.Show()
+            Dim positions As New List(Of Long)
+            Dim player As New DSPlayer(form.Handle, form.Handle) With {.FilePath = PlayerHarness.Media("clip.avi")}
+            AddHandler player.CurrentPosition, Sub(position) positions.Add(position)
+            Assert.Equal(0, player.LoadFile())
+            player.Play()
+            player.FilePath = PlayerHarness.Media("tone.wav")
+            Assert.Equal(0, player.LoadFile())
+            Assert.Equal(0, player.Play())
+            positions.Clear()
+            PlayerHarness.Pump(300)
+            Assert.NotEmpty(positions)
+            player.Dispose()
+        End Using
     End Sub
 
     <Fact>
@@ -82,6 +99,24 @@ Public Class PlayerJobTests
             Assert.Equal("Stopped", h.Events.Last())
             Assert.Equal("00:00:00", h.Player.lblDuration.Text)
         End Using
+
+        ' Sound alone, and video whose stream header gives no frame time, fast forward too.
+        Dim noFrameTime As String = Path.Combine(Path.GetTempPath(), "noframetime.avi")
+        Dim bytes As Byte() = File.ReadAllBytes(PlayerHarness.Media("clip.avi"))
+        Array.Clear(bytes, Text.Encoding.ASCII.GetString(bytes).IndexOf("strh") + 32, 4)
+        File.WriteAllBytes(noFrameTime, bytes)
+        For Each name As String In {"tone.wav", noFrameTime}
+            Using h As New PlayerHarness()
+                h.Load(name)
+                h.Player.btnFastFwd.PerformClick()
+                Dim functionality As Object = PlayerHarness.Field(Of Object)(h.Player, "functionality")
+                Assert.Equal(DSPlayer.PlayerState.FAST_FORWARD, PlayerHarness.Field(Of DSPlayer)(functionality, "_dsPlayerObj").CurrentPlayerState)
+                ' The one-second tone ends within its first half second; the other clip has no length.
+                PlayerHarness.Pump(750)
+                Assert.Contains("Stopped", h.Events)
+            End Using
+        Next
+        File.Delete(noFrameTime)
     End Sub
 
     <Fact>
@@ -208,6 +243,18 @@ Public Class PlayerJobTests
             Assert.DoesNotContain("Next True", h.Events)
             PlayerHarness.Pump(1000)
             Assert.Equal(1, h.Events.FindAll(Function(e) e = "Next True").Count)
+        End Using
+
+        ' A photo does not advance once another file is loaded or continuous playback is off.
+        Using h As New PlayerHarness(continuous:=True)
+            h.Player.tmrPhotoInterval.Interval = 300
+            h.Load("photo.png", "Photo")
+            h.Load("clip.avi")
+            PlayerHarness.Pump(600)
+            h.Load("photo.png", "Photo")
+            h.Player.btnContinuousFilePlayback.PerformClick()
+            PlayerHarness.Pump(600)
+            Assert.DoesNotContain("Next True", h.Events)
         End Using
     End Sub
 
