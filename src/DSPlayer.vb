@@ -13,14 +13,8 @@ Public Class DSPlayer
     Private _filePath As String = String.Empty
     Private _hResult As Integer = 0
     Private WithEvents _timerPlaybackVideo As Timer
-    ''' <summary>
-    ''' Set by XLocation and passed to SetWindowPosition as the left edge.
-    ''' </summary>
-    Private _wndStartPosition As Integer = 0
-    ''' <summary>
-    ''' Set by YLocation and passed to SetWindowPosition as the top edge.
-    ''' </summary>
-    Private _wndStopPosition As Integer = 0
+    Private _wndLeft As Integer = 0
+    Private _wndTop As Integer = 0
     Private _wndWidth As Integer = 320
     Private _wndHeight As Integer = 240
 
@@ -52,7 +46,7 @@ Public Class DSPlayer
     ''' Holds VideoInfoHeader.AvgTimePerFrame, one frame's duration in 100-ns units. Ten frames at
     ''' the 333333 fallback step 3,333,330 units, about 0.33 s.
     ''' </summary>
-    Private _avgFrameperSeconds As Long
+    Private _avgTimePerFrame As Long
     Private _videoWidth As Integer = 0
     Private _videoHeight As Integer = 0
     Private _frameRate As Double
@@ -212,19 +206,19 @@ Public Class DSPlayer
     ''' </summary>
     Public Sub NextFrame()
         Pause()
-        Dim dblTime As Long = 0
+        Dim newTime As Long = 0
         _fastForwardClicked = True
         _rewindIsClicked = False
         If Me._seekByFrames Then
             If Not Me._isVideoPresent Then
                 Return
             End If
-            dblTime = SeekForwardByFrame()
+            newTime = SeekForwardByFrame()
         ElseIf Me._seekBySeconds Then
-            dblTime = SeekForwardByTime()
+            newTime = SeekForwardByTime()
         End If
         ' Past the stop position the seek is clamped to it and Next is disabled.
-        If dblTime > _stopPosition Then
+        If newTime > _stopPosition Then
             _dsSeekObj.SetPositions(_stopPosition, AMSeekingSeekingFlags.AbsolutePositioning, _stopPosition, AMSeekingSeekingFlags.AbsolutePositioning)
             RaiseEvent ToggleStateNextFrameButton(False)
             RaiseEvent ToggleStatePrevFrameButton(True)
@@ -232,7 +226,7 @@ Public Class DSPlayer
         End If
 
 
-        _hResult = _dsSeekObj.SetPositions(dblTime, AMSeekingSeekingFlags.AbsolutePositioning, _stopPosition, AMSeekingSeekingFlags.AbsolutePositioning)
+        _hResult = _dsSeekObj.SetPositions(newTime, AMSeekingSeekingFlags.AbsolutePositioning, _stopPosition, AMSeekingSeekingFlags.AbsolutePositioning)
         If _hResult < 0 Then
         End If
         RaiseEvent ToggleStateNextFrameButton(True)
@@ -242,7 +236,7 @@ Public Class DSPlayer
 
     Public Sub PreviousFrame()
         Pause()
-        Dim dblTime As Long
+        Dim newTime As Long
 
         _rewindIsClicked = True
 
@@ -251,14 +245,14 @@ Public Class DSPlayer
             If Not Me._isVideoPresent Then
                 Return
             End If
-            dblTime = SeekBackwardByFrame()
+            newTime = SeekBackwardByFrame()
         ElseIf Me._seekBySeconds Then
-            dblTime = SeekBackwardByTime()
+            newTime = SeekBackwardByTime()
         End If
 
         ' At or before the start the seek is clamped to 0 and Previous is disabled, since the
         ' backward helpers may return negative times.
-        If dblTime <= 0 Then
+        If newTime <= 0 Then
             _hResult = _dsSeekObj.SetPositions(0, AMSeekingSeekingFlags.AbsolutePositioning, _stopPosition, AMSeekingSeekingFlags.AbsolutePositioning)
             RaiseEvent ToggleStateNextFrameButton(True)
             RaiseEvent ToggleStatePrevFrameButton(False)
@@ -267,7 +261,7 @@ Public Class DSPlayer
             End If
 
         Else
-            _hResult = _dsSeekObj.SetPositions(dblTime, AMSeekingSeekingFlags.AbsolutePositioning, _stopPosition, AMSeekingSeekingFlags.AbsolutePositioning)
+            _hResult = _dsSeekObj.SetPositions(newTime, AMSeekingSeekingFlags.AbsolutePositioning, _stopPosition, AMSeekingSeekingFlags.AbsolutePositioning)
             If _hResult < 0 Then
             End If
             RaiseEvent ToggleStateNextFrameButton(True)
@@ -409,7 +403,7 @@ Public Class DSPlayer
         If Not IsNothing(_dsVideoWin) Then
 
             ' Set the bounds of the preview window
-            _hResult = _dsVideoWin.SetWindowPosition(_wndStartPosition, _wndStopPosition, _wndWidth, _wndHeight)
+            _hResult = _dsVideoWin.SetWindowPosition(_wndLeft, _wndTop, _wndWidth, _wndHeight)
             If _hResult < 0 Then
                 Return _hResult
             End If
@@ -427,8 +421,8 @@ Public Class DSPlayer
         If Not _isVideoPresent Then
             Return 0
         End If
-        _wndStartPosition = x
-        _wndStopPosition = y
+        _wndLeft = x
+        _wndTop = y
         _wndWidth = width
         _wndHeight = height
         _hResult = PreviewWindowSettings()
@@ -664,18 +658,18 @@ Public Class DSPlayer
 
                 ' Get the File Width and height
 
-                _avgFrameperSeconds = vih.AvgTimePerFrame
+                _avgTimePerFrame = vih.AvgTimePerFrame
                 _videoHeight = vih.BmiHeader.Height
                 _videoWidth = vih.BmiHeader.Width
-                If _avgFrameperSeconds = 0 Then
+                If _avgTimePerFrame = 0 Then
                     ' 333333 units is one frame at 30 fps, used when the header gives no frame
                     ' time.
-                    _avgFrameperSeconds = 333333
+                    _avgTimePerFrame = 333333
 
                 End If
                 If _frameRate = 0.0 Then
                     ' Frames per second from the frame time in 100-ns units, or its 30 fps fallback.
-                    _frameRate = 10000000 / _avgFrameperSeconds
+                    _frameRate = 10000000 / _avgTimePerFrame
                 End If
                 ' The first video stream wins; later streams are not inspected.
                 Exit For
@@ -739,28 +733,28 @@ Public Class DSPlayer
 
     Private Function SeekForwardByFrame() As Long
 
-        Return _avgFrameperSeconds * _noOfFrames + _currentPosition
+        Return _avgTimePerFrame * _noOfFrames + _currentPosition
     End Function
 
     Private Function SeekBackwardByTime() As Long
-        Dim dblTime As Long = 0
-        Dim currentTime As Long = 0
-        dblTime = _noOfSecs * 10000000
+        Dim stepTime As Long = 0
+        Dim newTime As Long = 0
+        stepTime = _noOfSecs * 10000000
         ' May go below zero; PreviousFrame clamps it to 0.
-        currentTime = _currentPosition - dblTime
-        Return currentTime
+        newTime = _currentPosition - stepTime
+        Return newTime
     End Function
 
     Private Function SeekBackwardByFrame() As Long
 
-        Return _currentPosition - _avgFrameperSeconds * _noOfFrames
+        Return _currentPosition - _avgTimePerFrame * _noOfFrames
     End Function
 
     ''' <summary>
     ''' Any state other than the two fast modes stops this timer on its next tick. Pause, Play or
     ''' StopPlaying therefore end fast motion just by changing _currentState.
     ''' </summary>
-    Private Sub _timerVideo_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles _timerPlaybackVideo.Tick
+    Private Sub _timerPlaybackVideo_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles _timerPlaybackVideo.Tick
         If _currentState = PlayerState.FAST_FORWARD Then
             ForwardVideo()
         ElseIf _currentState = PlayerState.FAST_BACKWARD Then
@@ -1010,13 +1004,13 @@ Public Class DSPlayer
     ''' </summary>
     Public WriteOnly Property XLocation() As Integer
         Set(ByVal value As Integer)
-            _wndStartPosition = value
+            _wndLeft = value
         End Set
     End Property
 
     Public WriteOnly Property YLocation() As Integer
         Set(ByVal value As Integer)
-            _wndStopPosition = value
+            _wndTop = value
         End Set
     End Property
 
