@@ -144,8 +144,6 @@ Public Class DSPlayer
     ''' </summary>
     Public Sub TakeSnapshot(ByVal fileName As String)
 
-        Dim sampleSize As Size = New Size(Me._videoWidth, Me._videoHeight)
-
         Me._dsMediaDetObj = New DirectShowLib.DES.MediaDet()
         Me._dsSeekObj = Me._dsGraphObj
         _dsMediaObj = Me._dsGraphObj
@@ -174,15 +172,11 @@ Public Class DSPlayer
             End If
 
             ' Capture the still from the current position
-            _hResult = Me._dsMediaDetObj.WriteBitmapBits(length * dblTime, sampleSize.Width, sampleSize.Height, fileName)
+            _hResult = Me._dsMediaDetObj.WriteBitmapBits(length * dblTime, Me._videoWidth, Me._videoHeight, fileName)
             If _hResult < 0 Then
                 Marshal.ThrowExceptionForHR(_hResult)
             End If
 
-        Catch ex As System.Runtime.InteropServices.COMException
-            Throw
-        Catch ex As Exception
-            Throw
         Finally
 
             If Not Me._dsMediaDetObj Is Nothing Then
@@ -227,8 +221,6 @@ Public Class DSPlayer
 
 
         _hResult = _dsSeekObj.SetPositions(newTime, AMSeekingSeekingFlags.AbsolutePositioning, _stopPosition, AMSeekingSeekingFlags.AbsolutePositioning)
-        If _hResult < 0 Then
-        End If
         RaiseEvent ToggleStateNextFrameButton(True)
         RaiseEvent ToggleStatePrevFrameButton(True)
 
@@ -257,13 +249,8 @@ Public Class DSPlayer
             RaiseEvent ToggleStateNextFrameButton(True)
             RaiseEvent ToggleStatePrevFrameButton(False)
 
-            If _hResult < 0 Then
-            End If
-
         Else
             _hResult = _dsSeekObj.SetPositions(newTime, AMSeekingSeekingFlags.AbsolutePositioning, _stopPosition, AMSeekingSeekingFlags.AbsolutePositioning)
-            If _hResult < 0 Then
-            End If
             RaiseEvent ToggleStateNextFrameButton(True)
             RaiseEvent ToggleStatePrevFrameButton(True)
         End If
@@ -440,7 +427,7 @@ Public Class DSPlayer
         ' Only a PAUSED or PLAYING player whose timer LoadFile has not released keeps its position
         ' timer. Every other gets a new one at 100 ms, i.e. ten CurrentPosition events a second; the
         ' old one is disposed, since in the fast modes it is still running.
-        If _tmrNotifyCurrentPosition Is Nothing Or _currentState = DSPlayer.PlayerState.NONE Or _currentState = DSPlayer.PlayerState.PLAYING_STOPPED Or _currentState = DSPlayer.PlayerState.FAST_BACKWARD Or _currentState = DSPlayer.PlayerState.FAST_FORWARD Then
+        If _tmrNotifyCurrentPosition Is Nothing Or _currentState = PlayerState.NONE Or _currentState = PlayerState.PLAYING_STOPPED Or _currentState = PlayerState.FAST_BACKWARD Or _currentState = PlayerState.FAST_FORWARD Then
             If _tmrNotifyCurrentPosition IsNot Nothing Then _tmrNotifyCurrentPosition.Dispose()
             _tmrNotifyCurrentPosition = New Timer()
             _tmrNotifyCurrentPosition.Interval = 100
@@ -480,7 +467,7 @@ Public Class DSPlayer
     ''' </summary>
     Public Function StopPlaying() As Integer
 
-        If _currentState = PlayerState.PLAYING_FILE Or _currentState = PlayerState.PAUSED Or _currentState = PlayerState.FAST_BACKWARD Or _currentState = DSPlayer.PlayerState.FAST_FORWARD Then
+        If _currentState = PlayerState.PLAYING_FILE Or _currentState = PlayerState.PAUSED Or _currentState = PlayerState.FAST_BACKWARD Or _currentState = PlayerState.FAST_FORWARD Then
 
             If Not IsNothing(_dsMediaObj) Then
                 _hResult = _dsMediaObj.Stop()
@@ -519,7 +506,7 @@ Public Class DSPlayer
     ''' stored HRESULT.
     ''' </summary>
     Public Function Pause() As Integer
-        If _currentState = PlayerState.PLAYING_FILE Or _currentState = PlayerState.FAST_BACKWARD Or _currentState = DSPlayer.PlayerState.FAST_FORWARD Then
+        If _currentState = PlayerState.PLAYING_FILE Or _currentState = PlayerState.FAST_BACKWARD Or _currentState = PlayerState.FAST_FORWARD Then
             _hResult = _dsMediaObj.Pause()
             If _hResult < 0 Then
                 Return _hResult
@@ -555,12 +542,10 @@ Public Class DSPlayer
                 RaiseEvent ToggleStateNextFrameButton(True)
                 RaiseEvent ToggleStatePrevFrameButton(True)
             End If
-        ElseIf _currentState = PlayerState.PLAYING_STOPPED Then
-
         End If
 
         ' With the graph stopped, StopWhenReady renders the frame at the new position.
-        If _currentState <> PlayerState.PAUSED And _currentState <> PlayerState.PLAYING_FILE And _currentState <> PlayerState.FAST_FORWARD And _currentState <> DSPlayer.PlayerState.FAST_BACKWARD Then
+        If _currentState <> PlayerState.PAUSED And _currentState <> PlayerState.PLAYING_FILE And _currentState <> PlayerState.FAST_FORWARD And _currentState <> PlayerState.FAST_BACKWARD Then
             _dsMediaObj.StopWhenReady()
         End If
 
@@ -603,8 +588,7 @@ Public Class DSPlayer
     Private Function CheckForVideoStream() As Integer
         Dim streams As Integer = 0
 
-        Dim mediaTypeObj As DirectShowLib.AMMediaType = New AMMediaType()
-        Dim pBasicVideoObj As DirectShowLib.IBasicVideo = Nothing
+        Dim mediaTypeObj As AMMediaType = New AMMediaType()
         Dim vih As New VideoInfoHeader()
         ' Cleared first so a file without a video stream does not inherit the flag from the
         ' previous file.
@@ -705,9 +689,6 @@ Public Class DSPlayer
             'set the video window fullscreen mode to true
             If value Then
                 _hResult = _dsVideoWin.put_FullScreenMode(OABool.True)
-                If _hResult = 0 Then
-                Else
-                End If
             ElseIf Not value Then
                 _dsVideoWin.put_FullScreenMode(OABool.False)
 
@@ -771,13 +752,9 @@ Public Class DSPlayer
 
         _dsMediaPos = _dsGraphObj
         _hResult = _dsMediaPos.get_CurrentPosition(position)
-        If _hResult < 0 Then
-        End If
         Dim duration As Double
 
         _hResult = _dsMediaPos.get_Duration(duration)
-        If _hResult < 0 Then
-        End If
 
 
         ' IMediaPosition works in seconds, so each tick moves _seekSpeed / FrameRate seconds. With
@@ -794,9 +771,6 @@ Public Class DSPlayer
         ' Use Math.Min to ensure that the seek position is not more than the
         ' duration of the stream.
         _hResult = _dsMediaPos.put_CurrentPosition(Math.Min(duration, newPosition))
-
-        If _hResult < 0 Then
-        End If
     End Sub
 
     Private Sub BackwardVideo()
@@ -804,14 +778,10 @@ Public Class DSPlayer
 
         _dsMediaPos = _dsGraphObj
         _hResult = _dsMediaPos.get_CurrentPosition(position)
-        If _hResult < 0 Then
-        End If
 
 
         Dim duration As Double
         _hResult = _dsMediaPos.get_Duration(duration)
-        If _hResult < 0 Then
-        End If
 
 
         ' Same step as ForwardVideo, taken backwards: 2 / 25 fps = 0.08 s per tick.
@@ -834,10 +804,6 @@ Public Class DSPlayer
         ' duration of the stream.
 
         _hResult = _dsMediaPos.put_CurrentPosition(Math.Min(duration, newPosition))
-
-
-        If _hResult < 0 Then
-        End If
     End Sub
 
     Public Sub Dispose() Implements System.IDisposable.Dispose
@@ -932,9 +898,6 @@ Public Class DSPlayer
                     End If
 
                     RaiseEvent EndOfFile(_filePath)
-                    Exit Select
-                Case EventCode.ErrorAbort
-                    Exit Select
             End Select
 
             ' An EC_COMPLETE with both parameters zero ends the drain at once; events queued

@@ -72,10 +72,6 @@ Public Interface IVideoWindow
     <PreserveSig> Function SetWindowPosition(ByVal left As Integer, ByVal top As Integer, ByVal width As Integer, ByVal height As Integer) As Integer
 End Interface
 
-<ComImport, Guid("d9e097f7-a0fe-49fc-b508-07d364c01d7c"), InterfaceType(ComInterfaceType.InterfaceIsIUnknown)>
-Public Interface IBasicVideo
-End Interface
-
 <ComImport, Guid("6475b064-a6e4-45dd-9f35-0b16a7492f55"), InterfaceType(ComInterfaceType.InterfaceIsIUnknown)>
 Public Interface IAMExtendedSeeking
 End Interface
