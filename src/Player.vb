@@ -391,9 +391,7 @@ Public Class Player
     ''' </summary>
     Private Sub SetFileNameLocation()
         Dim xCord As Integer
-        Dim perviousWidth As Integer
         Dim yCord As Integer
-        perviousWidth = lblFileName.Width
         yCord = lblFileName.Bounds.Y
         lblFileName.AutoSize = True
         xCord = CInt((lblFileName.Width) / 2)
@@ -413,15 +411,15 @@ Public Class Player
 
     Public Sub LoadFile_Control(ByVal fileName As String, ByVal fileType As String)
         Try
-            Dim isAudioFile As Boolean = False
-            ' isAudioFile is True only for the "Photo" type, compared case-insensitively. That
+            Dim isImage As Boolean = False
+            ' isImage is True only for the "Photo" type, compared case-insensitively. That
             ' path disables playback controls. With continuous playback on, it also starts
             ' tmrPhotoInterval, whose 3000 ms interval keeps each photo on screen for three
             ' seconds before the next file is requested.
             If String.Compare(fileType, "Photo", True, CultureInfo.InvariantCulture) = 0 Then
-                isAudioFile = True
+                isImage = True
             Else
-                isAudioFile = False
+                isImage = False
             End If
             Me.Cursor = Cursors.WaitCursor
             fileNameToLoad = fileName
@@ -435,7 +433,7 @@ Public Class Player
             lblscrollPos.Y = 0
             pnlPlayerBase.AutoScrollPosition = lblscrollPos
 
-            functionality.LoadFileInPlayer(fileName, cboZoom.SelectedIndex, isAudioFile)
+            functionality.LoadFileInPlayer(fileName, cboZoom.SelectedIndex, isImage)
             If (functionality.IsFileLoadedInPlayer) Then
                 If cboZoom.SelectedIndex <> 0 Then
                     SetScrollBarPosition(True)
@@ -462,7 +460,7 @@ Public Class Player
                 DisableAllControls()
             End If
 
-            If isAudioFile Then
+            If isImage Then
 
                 EnableBtnPlay_Pause = False
                 DisableAllVideoControls()
@@ -989,10 +987,10 @@ Public Class Player
 
     Private Sub TakeSnapshot()
         Try
-            Dim _playerState As PlayerSate
-            _playerState = functionality.CurrentState
+            Dim playerState As PlayerSate
+            playerState = functionality.CurrentState
             ' A playing file is paused before the frame is captured.
-            If _playerState = PlayerSate.PLAYING Then
+            If playerState = PlayerSate.PLAYING Then
                 functionality.PauseFile()
             End If
 
@@ -1001,16 +999,12 @@ Public Class Player
             ' below.
             Dim str As String = lblDuration.Text
             Dim parts As String() = str.Split(New [Char]() {":"c})
-            'TimeSpan(Int32, Int32, Int32)
             Dim lastFrameTime As New TimeSpan(Int32.Parse(parts(0)), Int32.Parse(parts(1)), Int32.Parse(parts(2)))
             ' The default date is the source file's creation time plus the current position. For
             ' example, creation time T and position 00:01:30 give T + 90 s.
             Dim defaultFileDate As Date = IO.File.GetCreationTime(fileNameToLoad)
             defaultFileDate = defaultFileDate.Add(lastFrameTime)
 
-            Dim version As String = ProductInfo.ProductVersion
-            Dim arrVersion As String() = version.Split(New [Char]() {"."c})
-            Dim ver As System.Version = New System.Version(CInt(arrVersion(0)), 0)
             ' The snapshot gets a random name in the temp folder. The folder is created when
             ' missing, and any file already at that path is deleted before the capture.
             Dim SnapshotFileName As String = IO.Path.Combine(GetTempFolderName, IO.Path.GetRandomFileName())

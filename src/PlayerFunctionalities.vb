@@ -227,16 +227,11 @@ Friend Class PlayerFunctionalities
 
         Catch ex As Exception
             SMPGlobals.WriteInLog("Error Occured in PlayerFunctionalities.ResumeFile() " & ex.StackTrace, SMPGlobals.LogFileType.Errors)
-        Finally
-
         End Try
     End Sub
     'to play the file directly using user control
     Public Function PlayFile() As Integer
-        Dim returnVal As Integer = 0
-
-        returnVal = _dsPlayerObj.Play()
-        Return returnVal
+        Return _dsPlayerObj.Play()
 
     End Function
     'to pause a file
@@ -313,7 +308,6 @@ Friend Class PlayerFunctionalities
         End Select
     End Function
 
-    'Target: when the mouse wheel is moved, it will forward the file if moved up and backeard when moved down.
     Public Sub UpdatePlaybackSpeed()
         ' This re-applies PlaybackSpeedMode in the current direction. Plain playback is sent
         ' forward, and any other state is ignored.
@@ -474,8 +468,6 @@ Friend Class PlayerFunctionalities
             ' without notice.
             _dsPlayerObj.SeekFile(val)
         Catch ex As Exception
-
-        Finally
 
         End Try
 

@@ -1,8 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' The larger program's globals that the player uses: its error log, its temp folder and its
-''' version.
+''' The larger program's globals that the player uses: its error log and its temp folder.
 ''' </summary>
 Namespace Global.SMPGlobals
 
@@ -26,16 +25,6 @@ Namespace Global.SMPGlobals
         Public Function GetTempFolderName() As String
             Return Path.Combine(Path.GetTempPath(), Application.ProductName)
         End Function
-
-    End Module
-
-    Public Module ProductInfo
-
-        Public ReadOnly Property ProductVersion As String
-            Get
-                Return GetType(ProductInfo).Assembly.GetName().Version.ToString()
-            End Get
-        End Property
 
     End Module
 
