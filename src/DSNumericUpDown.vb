@@ -82,10 +82,10 @@ Public Class DSNumericUpDown
                 baseText = baseText.Remove(_textBox.SelectionStart, _textBox.SelectionLength)
             End If
 
-            Dim beforeText As String = baseText.Insert(_textBox.SelectionStart, newText)
+            Dim afterText As String = baseText.Insert(_textBox.SelectionStart, newText)
 
-            If IsNumeric(beforeText) Then
-                If CType(beforeText, Double) > Me.Maximum Then
+            If IsNumeric(afterText) Then
+                If CType(afterText, Double) > Me.Maximum Then
                     Return False
                 End If
             Else

@@ -87,7 +87,7 @@ Public Class SeekSettings
 
     End Sub
 
-    Private Sub tbxSeekFrames_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub nudSeekFrames_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
 
 
         If Not Char.IsNumber(e.KeyChar) And Not e.KeyChar = ControlChars.Back Then
@@ -128,7 +128,7 @@ Public Class SeekSettings
 
     End Sub
 
-    Private Sub tbxSeekFrames_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub nudSeekFrames_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         If IsNumeric(nudSeekFrames.Text) = False Then
             nudSeekFrames.Text = String.Empty
@@ -136,7 +136,7 @@ Public Class SeekSettings
 
     End Sub
 
-    Private Sub tbxSeekSeconds_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub nudSeekSeconds_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
 
         If IsNumeric(nudSeekSeconds.Text) = False Then
@@ -146,7 +146,7 @@ Public Class SeekSettings
 
     End Sub
 
-    Private Sub tbxSeekFrames_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub nudSeekFrames_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
 
         If IsNumeric(nudSeekFrames.Text) = False Then
             nudSeekFrames.Text = CStr(5)
@@ -158,7 +158,7 @@ Public Class SeekSettings
 
     End Sub
 
-    Private Sub tbxSeekSeconds_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub nudSeekSeconds_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
 
 
         If IsNumeric(nudSeekSeconds.Text) = False Then
